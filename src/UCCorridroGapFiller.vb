@@ -15,7 +15,7 @@ Public Class UCCorridroGapFiller
             ' AndAlso skips fetching the base objects when the entry is not numeric.
             If ControleerNumerischVeld(TXT_InsertValue) = True AndAlso C3DFunctions.GetBaseObjects() = True Then
                 ' Changing the drawing from a panel needs a document lock.
-                Dim doclock = C3DFunctions.AcadDoc.LockDocument() 'activate the document
+                Using doclock As DocumentLock = C3DFunctions.AcadDoc.LockDocument() 'activate the document
                 Using myT As Transaction = C3DFunctions.m_tm.StartTransaction()
                     ' This text must match the first entry added to the combo box on load.
                     If CBO_Corridor.SelectedItem = "All Corridors" Then
@@ -47,6 +47,8 @@ Public Class UCCorridroGapFiller
                             ' discarded.
                             myT.Commit()
                         Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, "Corridor Gap filler - Insertion failed")
+                            Exit Sub
                         End Try
                     Else
                         Try
@@ -58,8 +60,8 @@ Public Class UCCorridroGapFiller
                                     For Each CBLine As Baseline In CorridorObject.Baselines
                                         For Each BReg As BaselineRegion In CBLine.BaselineRegions
                                             ' Here there is no per-region Try, so one failing
-                                            ' region ends the loop before Commit and no station on
-                                            ' this corridor is kept.
+                                            ' region ends the loop before Commit, no station on
+                                            ' this corridor is kept and the error is shown.
                                             Fout = BReg.StartStation + TXT_InsertValue.Text
                                             BReg.AddStation(Fout, "Corridor Gap Filler")
                                         Next BReg
@@ -70,15 +72,16 @@ Public Class UCCorridroGapFiller
                             Next objId
                             myT.Commit()
                         Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, "Corridor Gap filler - Insertion failed")
+                            Exit Sub
                         End Try
                     End If
                 End Using 'release transaction
 
                 ' The lock is released only after the transaction has ended.
-                doclock.Dispose() 'release the documentlock
-            End If
+                End Using 'release the documentlock
             Try
-                Dim doclock = C3DFunctions.AcadDoc.LockDocument() 'activate the document
+                Using doclock As DocumentLock = C3DFunctions.AcadDoc.LockDocument() 'activate the document
                 Using myT As Transaction = C3DFunctions.m_tm.StartTransaction()
                     'Rebuild corridor
                     For Each objId As ObjectId In C3DFunctions.CivilDoc.CorridorCollection
@@ -99,10 +102,12 @@ Public Class UCCorridroGapFiller
                     Next objId
                     myT.Commit()
                 End Using 'release transaction
-                doclock.Dispose() 'release the documentlock
+                End Using 'release the documentlock
                 MsgBox("The extra assemblies are added to the selected corridor(s)", MsgBoxStyle.Information, "Corridor Gap filler - Insertion complete")
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Corridor Gap filler - Rebuild failed")
             End Try
+            End If
 
         Catch ex As Exception
 

@@ -65,19 +65,21 @@ Public Class PaletteTests
         Dim palette = Open("Road A:0-100;0-3", "Ramp B:0-40")
         Add(palette, "Ramp B", "5")
         Assert.Equal({"Road A:0-100 [];0-3 [] not rebuilt", "Ramp B:0-40 [5] rebuilt with [5]"}, Report())
-        'A region shorter than the distance fails, and then none of the corridor's stations is kept
+        'A region shorter than the distance fails: none of the corridor's stations is kept, and the error is shown
         Add(palette, "Road A", "5")
-        Assert.Equal({"Road A:0-100 [];0-3 [] rebuilt with []", "Ramp B:0-40 [5] rebuilt with [5]"}, Report())
+        Assert.Equal({"Road A:0-100 [];0-3 [] not rebuilt", "Ramp B:0-40 [5] rebuilt with [5]"}, Report())
+        Assert.Equal(2, messages.Count)
+        Assert.StartsWith("Corridor Gap filler - Insertion failed: ", messages(1))
     End Sub
 
     <Fact>
     Public Sub RefusesADistanceThatIsNotNumeric()
         Dim palette = Open("Road A:0-100")
         Add(palette, "All Corridors", "abc")
-        Assert.Equal("Invalid input!!: This field requires a numeric value", messages(0))
+        Assert.Equal({"Invalid input!!: This field requires a numeric value"}, messages)
         Dim distance = Find(Of TextBox)(palette, "TXT_InsertValue")
         Assert.Equal({0, 3}, {distance.SelectionStart, distance.SelectionLength})
-        Assert.StartsWith("Road A:0-100 [] ", Report()(0))
+        Assert.Equal({"Road A:0-100 [] not rebuilt"}, Report())
     End Sub
 
     <Fact>
