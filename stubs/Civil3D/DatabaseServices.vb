@@ -3,7 +3,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum OpenMode
         ForRead
-        ForWrite
     End Enum
 
     Public Structure ObjectId
@@ -42,7 +41,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Function GetObject(id As ObjectId, mode As OpenMode) As DBObject
             Dim obj = db.Objects(id.Index)
             Top.Opened(obj)
-            If mode = OpenMode.ForWrite Then obj.UpgradeOpen()
             Return obj
         End Function
     End Class
