@@ -9,7 +9,7 @@ Public Class UCCorridroGapFiller
 
 
     Private Sub BTN_Add_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Add.Click
-        Dim Fout As Double
+        Dim NewStation As Double
         Dim CorridorObject As Corridor
         Try
             ' AndAlso skips fetching the base objects when the entry is not numeric.
@@ -34,8 +34,8 @@ Public Class UCCorridroGapFiller
                                                 ' The text is converted to Double implicitly, so a
                                                 ' region starting at station 100 with "0.01" entered
                                                 ' gets a station at 100.01.
-                                                Fout = BReg.StartStation + TXT_InsertValue.Text
-                                                BReg.AddStation(Fout, "Corridor Gap Filler")
+                                                NewStation = BReg.StartStation + TXT_InsertValue.Text
+                                                BReg.AddStation(NewStation, "Corridor Gap Filler")
                                             Catch ex As Exception
                                             End Try
                                         Next BReg
@@ -62,8 +62,8 @@ Public Class UCCorridroGapFiller
                                             ' Here there is no per-region Try, so one failing
                                             ' region ends the loop before Commit, no station on
                                             ' this corridor is kept and the error is shown.
-                                            Fout = BReg.StartStation + TXT_InsertValue.Text
-                                            BReg.AddStation(Fout, "Corridor Gap Filler")
+                                            NewStation = BReg.StartStation + TXT_InsertValue.Text
+                                            BReg.AddStation(NewStation, "Corridor Gap Filler")
                                         Next BReg
                                     Next CBLine
                                     ' Only the first corridor with the chosen name is changed.
